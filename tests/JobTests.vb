@@ -21,8 +21,9 @@ Public Class JobTests
             For tries As Integer = 1 To 120
                 Threading.Thread.Sleep(500)
                 If File.Exists(output) AndAlso File.ReadAllText(output).Contains("LINE") Then
-                    If New FileInfo(output).Length = size Then Exit For
-                    size = New FileInfo(output).Length
+                    Dim length As Long = New FileInfo(output).Length
+                    If length = size Then Exit For
+                    size = length
                 End If
             Next
         Finally
