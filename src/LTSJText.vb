@@ -127,136 +127,139 @@ Public Class LTSJText
                 sr = New System.IO.StreamReader(filepath(gtemp), System.Text.Encoding.GetEncoding("Shift-JIS"))
                 sw = New System.IO.StreamWriter(newFilePath, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
 
-                'エンディングまで読み込む
-                Do While sr.EndOfStream = False
-                    drwx_text = sr.ReadLine()
-                    'Sytemポインターに"Text"を見つける
-                    If Mid(drwx_text, 1, 4) = "TEXT" Then
+                Try
+                    'エンディングまで読み込む
+                    Do While sr.EndOfStream = False
+                        drwx_text = sr.ReadLine()
+                        'Sytemポインターに"Text"を見つける
+                        If Mid(drwx_text, 1, 4) = "TEXT" Then
 
-                        itemp = drwx_text.IndexOf(";")
-                        If itemp > 0 Then
+                            itemp = drwx_text.IndexOf(";")
+                            If itemp > 0 Then
 
-                            '漢字があればの条件に変える（何もない行は　＝False)
+                                '漢字があればの条件に変える（何もない行は　＝False)
 
-                            If Chk_HanZenString(drwx_text, 1) > 0 Then
+                                If Chk_HanZenString(drwx_text, 1) > 0 Then
 
-                                ' IndexOf is zero-based and Mid is one-based, hence the +1 and +2
-                                ' offsets. "TEXT 64 32 Left 2 ;..." yields startx "64", starty
-                                ' "32", sizefont1 "Left" and astyle "2". Fields must be separated
-                                ' by single spaces.
-                                s1 = drwx_text.IndexOf(" ", 5)
-                                startx = Mid(drwx_text, 6, s1 - 5)
-                                s2 = drwx_text.IndexOf(" ", s1 + 1)
-                                starty = Mid(drwx_text, s1 + 2, s2 - s1 - 1)
+                                    ' IndexOf is zero-based and Mid is one-based, hence the +1 and +2
+                                    ' offsets. "TEXT 64 32 Left 2 ;..." yields startx "64", starty
+                                    ' "32", sizefont1 "Left" and astyle "2". Fields must be separated
+                                    ' by single spaces.
+                                    s1 = drwx_text.IndexOf(" ", 5)
+                                    startx = Mid(drwx_text, 6, s1 - 5)
+                                    s2 = drwx_text.IndexOf(" ", s1 + 1)
+                                    starty = Mid(drwx_text, s1 + 2, s2 - s1 - 1)
 
-                                s1 = drwx_text.IndexOf(" ", s2 + 1)
-                                sizefont1 = Mid(drwx_text, s2 + 2, s1 - s2 - 1)
+                                    s1 = drwx_text.IndexOf(" ", s2 + 1)
+                                    sizefont1 = Mid(drwx_text, s2 + 2, s1 - s2 - 1)
 
-                                Dim astyle As String
-                                astyle = Mid(drwx_text, s1 + 2, 1)
-                                hennkannmoji = Mid(drwx_text, itemp + 2, drwx_text.Length - itemp - 1)
-                                stratleng = hennkannmoji.Length
-                                ' Only the first character of the size field is used, converted
-                                ' implicitly. Size 3 gives scale 2, sizes 0-2 give 1, and a
-                                ' non-digit throws.
-                                sizeFont = astyle - 1       'フォントサイズ0～3
-                                If sizeFont < 1 Then
-                                    sizeFont = 1
-                                End If
-                                ' CInt throws if a coordinate field is not numeric.
-                                dstartx = CInt(startx)
-                                dstarty = CInt(starty)
-                                FromX = dstartx   'fromX
-                                If Mid(sizefont1, 1, 1) = "V" Then
-                                    FromY = dstarty   'fromY
-                                Else
-                                    FromY = dstarty
-                                End If
-                                '漢字文字数分以下をループ
-                                '漢字を文字ずつフォント取得のためのフォントデータを取得する
-                                '1文字単位
-                                For s2 = 1 To stratleng
-                                    kstchar = Mid(hennkannmoji, s2, 1)
-
-                                    ' A full-width character encodes as ESC $ B, two JIS bytes,
-                                    ' ESC ( B, so bytes 3 and 4 are its JIS code. An ASCII
-                                    ' character encodes as one byte.
-                                    bytekst = System.Text.Encoding.GetEncoding("ISO-2022-JP").GetBytes(kstchar)
-                                    '全角判定(.length>2は全部全角　全体のバイ数は漢字中に半角英数字は一文字一バイト)
-                                    If bytekst.Length > 4 Then
-                                        ' The key is the JIS code in hex, e.g. bytes 0x30 0x21
-                                        ' give "3021". JIS bytes lie in 0x21-0x7E, so each gives
-                                        ' two digits without padding.
-                                        kstchar2 = bytekst(3).ToString("X") & bytekst(4).ToString("X")
-                                        ' The advance is 30 units per scale step for full-width
-                                        ' and 15 for half-width, plus a one-unit gap, so 31 at
-                                        ' scale 1.
-                                        ltemp = 30 * sizeFont
-                                    Else
-                                        ' Half-width keys are padded with "00" to the four
-                                        ' characters the font records use.
-                                        kstchar2 = "00" & bytekst(0).ToString("X")
-                                        ltemp = 15 * sizeFont
+                                    Dim astyle As String
+                                    astyle = Mid(drwx_text, s1 + 2, 1)
+                                    hennkannmoji = Mid(drwx_text, itemp + 2, drwx_text.Length - itemp - 1)
+                                    stratleng = hennkannmoji.Length
+                                    ' Only the first character of the size field is used, converted
+                                    ' implicitly. Size 3 gives scale 2, sizes 0-2 give 1, and a
+                                    ' non-digit throws.
+                                    sizeFont = astyle - 1       'フォントサイズ0～3
+                                    If sizeFont < 1 Then
+                                        sizeFont = 1
                                     End If
+                                    ' CInt throws if a coordinate field is not numeric.
+                                    dstartx = CInt(startx)
+                                    dstarty = CInt(starty)
+                                    FromX = dstartx   'fromX
+                                    If Mid(sizefont1, 1, 1) = "V" Then
+                                        FromY = dstarty   'fromY
+                                    Else
+                                        FromY = dstarty
+                                    End If
+                                    '漢字文字数分以下をループ
+                                    '漢字を文字ずつフォント取得のためのフォントデータを取得する
+                                    '1文字単位
+                                    For s2 = 1 To stratleng
+                                        kstchar = Mid(hennkannmoji, s2, 1)
 
-                                    For itemp = 0 To 7184
-                                        ' The first four bytes of each font record hold its key as
-                                        ' hex text. A character with no matching record draws
-                                        ' nothing and does not advance the position.
-                                        textando = Chr(bytefont32(itemp, 0)) & Chr(bytefont32(itemp, 1)) & Chr(bytefont32(itemp, 2)) & Chr(bytefont32(itemp, 3))
-
-                                        If kstchar2 = textando Then
-                                            For ifilelen = 0 To 155
-
-                                                bytekst2(ifilelen) = bytefont32(itemp, ifilelen)
-                                            Next
-
-                                            bufTemp += DrawMoji(bytekst2, sizeFont, FromX, FromY)
-
-                                            If Mid(sizefont1, 1, 1) = "V" Then
-                                                ' When sizefont1 starts with "V", characters step 33
-                                                ' units per scale step along Y instead of X.
-                                                FromY += 11 * sizeFont * 3
-                                            Else
-                                                FromX = FromX + 1 * sizeFont + ltemp            'x次の文字へ移動
-                                            End If
-
-                                            ' Changing s2 inside the For loop skips both
-                                            ' characters of a literal "\n". The check runs only
-                                            ' after a matched character.
-                                            If Mid(hennkannmoji, s2 + 1, 2) = "\n" Then         '改行文字か?
-                                                s2 = s2 + 2
-                                                If Mid(sizefont1, 1, 1) = "V" Then
-                                                    FromY = dstarty
-                                                    ' A vertical break starts a new column 31 units per
-                                                    ' scale step to the left.
-                                                    FromX = FromX - 31 * sizeFont
-                                                Else
-                                                    FromX = dstartx
-                                                    FromY = FromY + 11 * sizeFont * 3
-                                                End If
-                                            End If
-                                            Exit For
+                                        ' A full-width character encodes as ESC $ B, two JIS bytes,
+                                        ' ESC ( B, so bytes 3 and 4 are its JIS code. An ASCII
+                                        ' character encodes as one byte.
+                                        bytekst = System.Text.Encoding.GetEncoding("ISO-2022-JP").GetBytes(kstchar)
+                                        '全角判定(.length>2は全部全角　全体のバイ数は漢字中に半角英数字は一文字一バイト)
+                                        If bytekst.Length > 4 Then
+                                            ' The key is the JIS code in hex, e.g. bytes 0x30 0x21
+                                            ' give "3021". JIS bytes lie in 0x21-0x7E, so each gives
+                                            ' two digits without padding.
+                                            kstchar2 = bytekst(3).ToString("X") & bytekst(4).ToString("X")
+                                            ' The advance is 30 units per scale step for full-width
+                                            ' and 15 for half-width, plus a one-unit gap, so 31 at
+                                            ' scale 1.
+                                            ltemp = 30 * sizeFont
+                                        Else
+                                            ' Half-width keys are padded with "00" to the four
+                                            ' characters the font records use.
+                                            kstchar2 = "00" & bytekst(0).ToString("X")
+                                            ltemp = 15 * sizeFont
                                         End If
 
+                                        For itemp = 0 To 7184
+                                            ' The first four bytes of each font record hold its key as
+                                            ' hex text. A character with no matching record draws
+                                            ' nothing and does not advance the position.
+                                            textando = Chr(bytefont32(itemp, 0)) & Chr(bytefont32(itemp, 1)) & Chr(bytefont32(itemp, 2)) & Chr(bytefont32(itemp, 3))
+
+                                            If kstchar2 = textando Then
+                                                For ifilelen = 0 To 155
+
+                                                    bytekst2(ifilelen) = bytefont32(itemp, ifilelen)
+                                                Next
+
+                                                bufTemp += DrawMoji(bytekst2, sizeFont, FromX, FromY)
+
+                                                If Mid(sizefont1, 1, 1) = "V" Then
+                                                    ' When sizefont1 starts with "V", characters step 33
+                                                    ' units per scale step along Y instead of X.
+                                                    FromY += 11 * sizeFont * 3
+                                                Else
+                                                    FromX = FromX + 1 * sizeFont + ltemp            'x次の文字へ移動
+                                                End If
+
+                                                ' Changing s2 inside the For loop skips both
+                                                ' characters of a literal "\n". The check runs only
+                                                ' after a matched character.
+                                                If Mid(hennkannmoji, s2 + 1, 2) = "\n" Then         '改行文字か?
+                                                    s2 = s2 + 2
+                                                    If Mid(sizefont1, 1, 1) = "V" Then
+                                                        FromY = dstarty
+                                                        ' A vertical break starts a new column 31 units per
+                                                        ' scale step to the left.
+                                                        FromX = FromX - 31 * sizeFont
+                                                    Else
+                                                        FromX = dstartx
+                                                        FromY = FromY + 11 * sizeFont * 3
+                                                    End If
+                                                End If
+                                                Exit For
+                                            End If
+
+                                        Next
                                     Next
-                                Next
-                                ' Emptying the line drops the original TEXT record, because only
-                                ' non-empty lines are written. Blank input lines are dropped too.
-                                drwx_text = ""
+                                    ' Emptying the line drops the original TEXT record, because only
+                                    ' non-empty lines are written. Blank input lines are dropped too.
+                                    drwx_text = ""
+                                End If
                             End If
                         End If
-                    End If
-                    If drwx_text.Length > 0 Then
+                        If drwx_text.Length > 0 Then
 
-                        sw.WriteLine(drwx_text)
-                    End If
-                Loop
+                            sw.WriteLine(drwx_text)
+                        End If
+                    Loop
 
-                ' All generated LINE records go after the copied lines, at the end of the file.
-                sw.Write(bufTemp)
-                sr.Close()
-                sw.Close()
+                    ' All generated LINE records go after the copied lines, at the end of the file.
+                    sw.Write(bufTemp)
+                Finally
+                    sr.Close()
+                    sw.Close()
+                End Try
 
                 My.Computer.Audio.Play(My.Resources.チャイム, AudioPlayMode.Background)
 
