@@ -27,7 +27,7 @@ Public Class JobTests
                 End If
             Next
         Finally
-            Process.GetProcessById(program.Id).Kill()
+            program.Kill()
         End Try
 
         Dim lines As String() = File.ReadAllLines(output, ShiftJis)
