@@ -1,6 +1,6 @@
 Public Class JobTests
 
-    ' J1, J2, J4: the program started with a .txt and an .asc converts the .asc only
+    ' The program started with a .txt and an .asc converts the .asc only
     <Fact>
     Public Sub CommandLineConvertsAscAndBuzzesOtherFiles()
         Dim folder As String = NewFolder()
@@ -37,7 +37,7 @@ Public Class JobTests
         Assert.Equal({asc, output, txt}, Directory.GetFiles(folder).OrderBy(Function(f) f, StringComparer.Ordinal))
     End Sub
 
-    ' J3: drag-enter accepts file drops only; a drop lists and converts every .asc
+    ' Drag-enter accepts file drops only; a drop lists and converts every .asc
     <Fact>
     Public Sub DropListsAndConvertsFileDropsOnly()
         Dim folder As String = NewFolder()
