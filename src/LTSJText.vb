@@ -290,7 +290,7 @@ Public Class LTSJText
 
         PVlngChklen = PIstrChkstr.Length
         For PVlngTemp = 1 To PVlngChklen
-            If PVobjShiftjis.GetByteCount(CType(Mid(PIstrChkstr, PVlngTemp, 1), String)) = 1 Then
+            If PVobjShiftjis.GetByteCount(Mid(PIstrChkstr, PVlngTemp, 1)) = 1 Then
                 If PIintChktype = 0 Then      'これってわからん
                     Chk_HanZenString = PVlngTemp
                     Exit For
@@ -415,8 +415,7 @@ Public Class LTSJText
                 oldy = fontmpy1
             End If
         Next
-        drawmoji = bufTemp
-        Return drawmoji
+        Return bufTemp
 
     End Function
 
