@@ -320,8 +320,6 @@ Public Class LTSJText
         'fontは最初の１バイトは無視する 文字データは弓形　最初から1バイトから最後まで
         Dim fontmpy As Integer
         Dim fontmpy1 As Integer
-        Dim tempy As Integer
-        Dim tempx As Integer
         Dim fontmpx As Integer
         Dim rettext As String
         Dim i As Integer
@@ -330,15 +328,11 @@ Public Class LTSJText
         Dim oldx As Integer
         Dim oldy As Integer
         '指定高さ
-        '文字讃の開始位置	左
         fontmpx = 32         '１フォント３２行
-        tempx = X
-        '下方向開始位置	上
-        tempy = Y
         'X位置 左
-        fontmpy = tempx
+        fontmpy = X
         'y位置 上
-        fontmpy1 = fontmpx * siz + tempy
+        fontmpy1 = fontmpx * siz + Y
 
         rettext = ""
         bufTemp = ""
@@ -350,7 +344,7 @@ Public Class LTSJText
             If a = Asc(" ") Then Exit For
             '上移動指定
             If Asc(" ") < a And a < Asc("'") Then
-                fontmpy = (a - Asc("!")) * siz + tempx       'fontmpy=現在の前文字開始位置(X位置)
+                fontmpy = (a - Asc("!")) * siz + X       'fontmpy=現在の前文字開始位置(X位置)
                 rettext &= " movex" & fontmpy
 
                 oldx = fontmpy
@@ -358,7 +352,7 @@ Public Class LTSJText
             End If
 
             If Asc("'") < a And a < Asc("@") Then
-                fontmpy = (a - Asc("""")) * siz + tempx       'fontmpy=現在の前文字開始位置(X位置)
+                fontmpy = (a - Asc("""")) * siz + X       'fontmpy=現在の前文字開始位置(X位置)
                 rettext &= " movex" & fontmpy
 
                 oldx = fontmpy
@@ -367,7 +361,7 @@ Public Class LTSJText
             ' Codes @ to [ draw a horizontal line to offsets 0-27, and ^ and _ continue with 28
             ' and 29. With siz 1 and X 64, "A" draws to x 65.
             If Asc("?") < a And a < Asc("\") Then
-                fontmpy = (a - Asc("@")) * siz + tempx
+                fontmpy = (a - Asc("@")) * siz + X
                 rettext &= " drwx" & fontmpy            'drwx=横に線をえがく
                 ' Each drawn segment becomes one "LINE Normal x1 y1 x2 y2" record ending in CRLF.
                 ' It runs from the previous pen point to the new one.
@@ -377,7 +371,7 @@ Public Class LTSJText
             End If
 
             If Asc("]") < a And a < Asc("`") Then
-                fontmpy = (a - Asc("B")) * siz + tempx
+                fontmpy = (a - Asc("B")) * siz + X
                 rettext &= " drwx" & fontmpy            'drwx=横に線をえがく
                 bufTemp &= "LINE Normal " & oldx & " " & oldy & " " & fontmpy & " " & fontmpy1 & vbCrLf
                 oldx = fontmpy
@@ -385,14 +379,14 @@ Public Class LTSJText
             End If
 
             If Asc("_") < a And a < Asc("~") Then
-                fontmpy = (a - Asc("`")) * siz + tempx
+                fontmpy = (a - Asc("`")) * siz + X
                 ' This sets only the target X and keeps oldx, so a following drwy draws a slanted
                 ' segment from the previous point.
                 rettext &= " nextx" & fontmpy           'nextx=横方向に線を書かずに移動
             End If
 
             If a = Asc("~") Then
-                fontmpy1 = fontmpx * siz + tempy
+                fontmpy1 = fontmpx * siz + Y
                 rettext &= " movey" & fontmpy1
                 oldx = fontmpy
                 oldy = fontmpy1
@@ -401,14 +395,14 @@ Public Class LTSJText
             ' Codes 161-191 move vertically and 192-224 draw vertically. A larger code gives a
             ' smaller y, e.g. 197 with siz 1 and Y 32 gives (32-5)+32 = 59.
             If 160 < a And a < 192 Then
-                fontmpy1 = ((fontmpx - (a - 160)) * siz) + tempy
+                fontmpy1 = ((fontmpx - (a - 160)) * siz) + Y
                 rettext &= " movey" & fontmpy1
                 oldx = fontmpy
                 oldy = fontmpy1
             End If
 
             If 191 < a And a < 225 Then
-                fontmpy1 = ((fontmpx - (a - 192)) * siz) + tempy
+                fontmpy1 = ((fontmpx - (a - 192)) * siz) + Y
                 rettext &= " drwy" & fontmpy1
                 bufTemp &= "LINE Normal " & oldx & " " & oldy & " " & fontmpy & " " & fontmpy1 & vbCrLf
                 oldx = fontmpy
