@@ -75,7 +75,7 @@ Public Class LTSJText
         Dim kstchar, kstchar2 As String
         Dim stratleng, s1, s2 As Integer
         Dim startx As String
-        Dim sizefont1 As String
+        Dim textAlign As String
         Dim starty As String
         Dim bytekst(-1) As Byte
         Dim bytefont32(7185, 156) As Byte
@@ -143,7 +143,7 @@ Public Class LTSJText
 
                                     ' IndexOf is zero-based and Mid is one-based, hence the +1 and +2
                                     ' offsets. "TEXT 64 32 Left 2 ;..." yields startx "64", starty
-                                    ' "32", sizefont1 "Left" and astyle "2". Fields must be separated
+                                    ' "32", textAlign "Left" and textSize "2". Fields must be separated
                                     ' by single spaces.
                                     s1 = drwx_text.IndexOf(" ", 5)
                                     startx = Mid(drwx_text, 6, s1 - 5)
@@ -151,16 +151,16 @@ Public Class LTSJText
                                     starty = Mid(drwx_text, s1 + 2, s2 - s1 - 1)
 
                                     s1 = drwx_text.IndexOf(" ", s2 + 1)
-                                    sizefont1 = Mid(drwx_text, s2 + 2, s1 - s2 - 1)
+                                    textAlign = Mid(drwx_text, s2 + 2, s1 - s2 - 1)
 
-                                    Dim astyle As String
-                                    astyle = Mid(drwx_text, s1 + 2, 1)
+                                    Dim textSize As String
+                                    textSize = Mid(drwx_text, s1 + 2, 1)
                                     hennkannmoji = Mid(drwx_text, itemp + 2, drwx_text.Length - itemp - 1)
                                     stratleng = hennkannmoji.Length
                                     ' Only the first character of the size field is used, converted
                                     ' implicitly. Size 3 gives scale 2, sizes 0-2 give 1, and a
                                     ' non-digit throws.
-                                    sizeFont = astyle - 1       'フォントサイズ0～3
+                                    sizeFont = textSize - 1       'フォントサイズ0～3
                                     If sizeFont < 1 Then
                                         sizeFont = 1
                                     End If
@@ -168,7 +168,7 @@ Public Class LTSJText
                                     dstartx = CInt(startx)
                                     dstarty = CInt(starty)
                                     FromX = dstartx   'fromX
-                                    If Mid(sizefont1, 1, 1) = "V" Then
+                                    If Mid(textAlign, 1, 1) = "V" Then
                                         FromY = dstarty   'fromY
                                     Else
                                         FromY = dstarty
@@ -214,8 +214,8 @@ Public Class LTSJText
 
                                                 bufTemp += DrawMoji(bytekst2, sizeFont, FromX, FromY)
 
-                                                If Mid(sizefont1, 1, 1) = "V" Then
-                                                    ' When sizefont1 starts with "V", characters step 33
+                                                If Mid(textAlign, 1, 1) = "V" Then
+                                                    ' When textAlign starts with "V", characters step 33
                                                     ' units per scale step along Y instead of X.
                                                     FromY += 11 * sizeFont * 3
                                                 Else
@@ -227,7 +227,7 @@ Public Class LTSJText
                                                 ' after a matched character.
                                                 If Mid(hennkannmoji, s2 + 1, 2) = "\n" Then         '改行文字か?
                                                     s2 = s2 + 2
-                                                    If Mid(sizefont1, 1, 1) = "V" Then
+                                                    If Mid(textAlign, 1, 1) = "V" Then
                                                         FromY = dstarty
                                                         ' A vertical break starts a new column 31 units per
                                                         ' scale step to the left.
