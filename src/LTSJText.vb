@@ -68,19 +68,19 @@ Public Class LTSJText
         Dim drwx_text As String                                     '入力テキスト
         Dim FromX, FromY As Integer
         Dim bufTemp As String                                '出力文字列
-        Dim chkext, retFistPath, retFileName, newFilePath As String
+        Dim chkext, retFolderPath, retFileName, newFilePath As String
         Dim hennkannmoji As String
         Dim sizeFont As Integer
         Dim i, j As Integer
         Dim kstchar, kstchar2 As String
-        Dim stratleng, s1, s2 As Integer
+        Dim strleng, s1, s2 As Integer
         Dim startx As String
         Dim textAlign As String
         Dim starty As String
         Dim bytekst(-1) As Byte
         Dim bytefont32(7185, 156) As Byte
         Dim bytekst2(156) As Byte
-        Dim textando As String
+        Dim fontKey As String
         Dim dstartx As Integer
         Dim dstarty As Integer
         Dim sr As IO.StreamReader
@@ -118,10 +118,10 @@ Public Class LTSJText
 
                 bufTemp = ""
 
-                retFistPath = System.IO.Path.GetDirectoryName(filepath(gtemp)) & "\"
+                retFolderPath = System.IO.Path.GetDirectoryName(filepath(gtemp)) & "\"
                 ' The copy is name_J.asc in the same folder, and an existing copy is overwritten.
                 retFileName = System.IO.Path.GetFileNameWithoutExtension(filepath(gtemp)) & "_J.asc"
-                newFilePath = retFistPath & retFileName
+                newFilePath = retFolderPath & retFileName
 
                 'Shift-JISとして開く
                 sr = New System.IO.StreamReader(filepath(gtemp), System.Text.Encoding.GetEncoding("Shift-JIS"))
@@ -156,7 +156,7 @@ Public Class LTSJText
                                     Dim textSize As String
                                     textSize = Mid(drwx_text, s1 + 2, 1)
                                     hennkannmoji = Mid(drwx_text, itemp + 2, drwx_text.Length - itemp - 1)
-                                    stratleng = hennkannmoji.Length
+                                    strleng = hennkannmoji.Length
                                     ' Only the first character of the size field is used, converted
                                     ' implicitly. Size 3 gives scale 2, sizes 0-2 give 1, and a
                                     ' non-digit throws.
@@ -176,7 +176,7 @@ Public Class LTSJText
                                     '漢字文字数分以下をループ
                                     '漢字を文字ずつフォント取得のためのフォントデータを取得する
                                     '1文字単位
-                                    For s2 = 1 To stratleng
+                                    For s2 = 1 To strleng
                                         kstchar = Mid(hennkannmoji, s2, 1)
 
                                         ' A full-width character encodes as ESC $ B, two JIS bytes,
@@ -204,9 +204,9 @@ Public Class LTSJText
                                             ' The first four bytes of each font record hold its key as
                                             ' hex text. A character with no matching record draws
                                             ' nothing and does not advance the position.
-                                            textando = Chr(bytefont32(itemp, 0)) & Chr(bytefont32(itemp, 1)) & Chr(bytefont32(itemp, 2)) & Chr(bytefont32(itemp, 3))
+                                            fontKey = Chr(bytefont32(itemp, 0)) & Chr(bytefont32(itemp, 1)) & Chr(bytefont32(itemp, 2)) & Chr(bytefont32(itemp, 3))
 
-                                            If kstchar2 = textando Then
+                                            If kstchar2 = fontKey Then
                                                 For ifilelen = 0 To 155
 
                                                     bytekst2(ifilelen) = bytefont32(itemp, ifilelen)
